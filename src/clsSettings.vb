@@ -24,9 +24,10 @@ Public Class clsSettings
     ''' <summary>
     ''' With an empty EncodeName the stored text passes through unchanged; otherwise the stored
     ''' text is the Base64 of the value's bytes in that encoding. EncodeName must not be
-    ''' Nothing, since Trim is called on it.
+    ''' Nothing, since Trim is called on it. As the default property it is read as
+    ''' gSettings("") and set as gSettings("Shift_JIS") = value.
     ''' </summary>
-    Public Property MailAddr(Optional ByVal EncodeName As String = "") As String
+    Default Public Property MailAddr(ByVal EncodeName As String) As String
         Get
             If EncodeName.Trim() <> "" Then
                 Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding(EncodeName)

@@ -56,6 +56,9 @@ Public Class frmDebugMain
         InitializeComponent()
 
         ' InitializeComponent() 呼び出しの後で初期化を追加
+        LoadAppDataPath()
+        GetJalnoDorSettings()
+        InitApplication()
 
         'クリップボード監視ウィンドウの登録
         NextHandle = SetClipboardViewer(Me.Handle)
@@ -97,40 +100,7 @@ Public Class frmDebugMain
             ChangeClipboardChain(Me.Handle, NextHandle)
 
             '━━正常に起動した場合、すべてのプロセスを閉じる(終了時点で多重起動のけんはクリアになっているので)
-            If mdlMain.ShutdownApps IsNot Nothing AndAlso mdlMain.ShutdownApps.Length > 0 Then
-                Dim s As String
-                Dim procName As String
-                Dim proc As Diagnostics.Process
-
-                For Each s In mdlMain.ShutdownApps
-
-                    ' GetProcessesByName takes a bare name, so "C:\x\foo.exe" becomes "foo". Every
-                    ' running process with that name is closed, not only the ones this program
-                    ' started.
-                    procName = System.IO.Path.GetFileNameWithoutExtension(s)
-
-                    Dim apps() As Diagnostics.Process = Diagnostics.Process.GetProcessesByName(procName)
-                    For Each proc In apps
-                        '正常終了
-                        Try
-                            ' Asks politely first and allows each process up to 2 seconds to exit.
-                            proc.CloseMainWindow()
-                            proc.WaitForExit(2000)
-                        Catch excp As Exception
-                            Me.PrintLog(proc.ProcessName & " の[CloseMainWindow]に失敗しました" & vbNewLine & excp.ToString)
-                        End Try
-                        '最後の手段として強制終了
-                        If Not proc.HasExited Then
-                            Try
-                                proc.Kill()
-                                proc.WaitForExit(2000)
-                            Catch excp As Exception
-                                Me.PrintLog(proc.ProcessName & " の[Kill]に失敗しました" & vbNewLine & excp.ToString)
-                            End Try
-                        End If
-                    Next
-                Next
-            End If
+            CloseShutdownApps()
 
         Catch ex As Exception
             Me.PrintLog("frmMain_Closed error. " & vbNewLine & ex.ToString & vbNewLine & ex.Message & vbNewLine & ex.StackTrace)
@@ -141,28 +111,7 @@ Public Class frmDebugMain
         Try
             Select Case m.Msg
                 Case WM_DRAWCLIPBOARD
-                    ' Another program can hold the clipboard open. Reading is retried up to 10
-                    ' times, 100 ms apart, so it waits about 1 second at most.
-                    Dim loopCnt As Integer = 0
-                    Dim strClip As String = ""
-
-                    'クリップボードから内容を取得
-                    Do While loopCnt < 10
-                        Try
-                            Dim iData As System.Windows.Forms.IDataObject
-                            iData = System.Windows.Forms.Clipboard.GetDataObject()
-                            If iData.GetDataPresent(DataFormats.Text) Then
-                                strClip = iData.GetData(DataFormats.Text)
-                                ' This flattens the text to one line: CR is dropped, and LF and
-                                ' tab become spaces. For example "a\r\nb\tc" becomes "a b c".
-                                strClip = strClip.Replace(vbCr, "").Replace(vbLf, " ").Replace(vbTab, " ")
-                            End If
-                            Exit Do
-                        Catch ex As Exception
-                            loopCnt += 1
-                            Threading.Thread.Sleep(100)
-                        End Try
-                    Loop
+                    Dim strClip As String = GetClipboardText()
 
                     If strClip.Trim <> "" Then
 

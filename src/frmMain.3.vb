@@ -31,7 +31,7 @@ Partial Public Class frmMain
 #End Region
 
 #Region "検索ボタン：押下"
-    Private Sub btnSearch_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnSearch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSearch.Click, mniTask_Search.Click
 
         Try
             Me.Cursor = Cursors.WaitCursor
@@ -283,110 +283,7 @@ Partial Public Class frmMain
 
                                 End If
 
-                                ' Relative item links and image paths get the search host
-                                ' prefixed; a blank image path becomes the placeholder image.
-                                If ss(1).IndexOf("http") < 0 Then
-                                    ss(1) = "https://www.shopfinder.example" & ss(1)
-                                End If
-                                If ss(2).Trim = "" Then
-                                    ss(2) = "/imgs/no_image.gif"
-                                End If
-                                If ss(2).IndexOf("http") < 0 Then
-                                    ss(2) = "https://www.shopfinder.example" & ss(2)
-                                End If
-
-                                Try
-                                    ' Files are numbered by jj, which counts only added items,
-                                    ' e.g. Std00000.imag, Std00001.imag.
-                                    Dim wFile As String = strFldr & "\" & "Std" & Format(jj, "00000") & ".imag"
-                                    Dim wErrFlag As Boolean = False
-                                    Dim wImage, wThumbnail As Image
-                                    ' A first download or load failure swaps in the placeholder
-                                    ' image and tries once more; a second failure rethrows and
-                                    ' ends the whole result display.
-                                    Do
-                                        Try
-                                            Call wWebClinet.DownloadFile(ss(2), wFile)
-                                            wImage = Image.FromFile(wFile)
-                                            Exit Do
-                                        Catch ex3 As Exception
-                                            Call PrintLog(ex3.ToString())
-                                            If wErrFlag Then
-                                                Throw ex3
-                                            Else
-                                                wErrFlag = True
-                                                ss(2) = "https://www.shopfinder.example/imgs/no_image.gif"
-                                            End If
-                                        End Try
-                                    Loop
-                                    wThumbnail = Me.createThumbnail(wImage, imgStdList.ImageSize.Width, imgStdList.ImageSize.Height)
-
-                                    'Stamp合成
-                                    Dim wIdxStamp As Integer = -1
-                                    Dim g As Graphics
-                                    Try
-                                        ' The index picks the shop stamp by position in imgStamp,
-                                        ' chosen from the image host.
-                                        If ss(2).IndexOf("yimg.jp") >= 0 Then                  'ヤフー
-                                            wIdxStamp = 1
-                                        ElseIf ss(2).IndexOf("rakuten.co.jp") >= 0 Then        '楽天
-                                            wIdxStamp = 2
-                                        ElseIf ss(2).IndexOf("amazon.com") >= 0 Then           'Amazon
-                                            wIdxStamp = 0
-                                        End If
-
-                                        If wIdxStamp >= 0 Then
-
-                                            Dim wAtt As New Imaging.ImageAttributes
-                                            If wIdxStamp = 0 Then
-                                                ' The colour key makes the stamp's near-white (230
-                                                ' to 255) or, for the other stamps, near-black (0 to
-                                                ' 25) pixels transparent, so only the mark covers
-                                                ' the thumbnail.
-                                                wAtt.SetColorKey(Color.FromArgb(230, 230, 230), Color.FromArgb(255, 255, 255))
-                                            Else
-                                                wAtt.SetColorKey(Color.FromArgb(0, 0, 0), Color.FromArgb(25, 25, 25))
-                                            End If
-                                            Dim wStamp As Image = imgStamp.Images(wIdxStamp)
-
-
-                                            g = Graphics.FromImage(wThumbnail)
-                                            Dim rect As New Rectangle(0, 0, imgStamp.ImageSize.Width, imgStamp.ImageSize.Height)
-                                            g.DrawImage(wStamp, rect, 0, 0, imgStamp.ImageSize.Width, imgStamp.ImageSize.Height, GraphicsUnit.Pixel, wAtt)
-                                        End If
-                                    Catch ex2 As Exception
-                                    End Try
-
-                                    '標準リストに表示
-                                    imgStdList.Images.Add(wThumbnail)
-                                    ' One index ties the ImageList entry, the list view item's
-                                    ' image and the key in pSearchImgTbl(0), which keeps the raw
-                                    ' TSV record. Every item goes to page 0.
-                                    Dim idxStd As Integer = imgStdList.Images.Count - 1
-                                    pSearchImgTbl(0).Add(idxStd, sRec)
-
-                                    '画像リストに登録
-                                    Dim wLvwImg As ListViewItem = lvwSearchImages.Items.Add(ss(3), idxStd)
-                                    wLvwImg.Tag = ss(1)
-
-                                    ' Records whose first field is 16 characters starting with
-                                    ' "BST" are highlighted.
-                                    If ss(0).Length = 16 AndAlso ss(0).Substring(0, 3) = "BST" Then
-                                        wLvwImg.BackColor = Color.LemonChiffon
-                                    End If
-                                    wLvwImg = Nothing
-                                    jj = jj + 1
-
-                                    'オブジェクトの解放
-                                    wImage.Dispose()
-                                    wThumbnail.Dispose()
-                                    If wIdxStamp >= 0 And Not (g Is Nothing) Then
-                                        g.Dispose()
-                                    End If
-
-                                Catch ex As Exception
-                                    Throw ex
-                                End Try
+                                AddSearchItem(sRec, 0, strFldr, jj, wWebClinet)
 
                             Next sRec
 
@@ -433,8 +330,174 @@ Partial Public Class frmMain
     End Sub
 #End Region
 
+#Region "検索結果：商品"
+    ''' <summary>
+    ''' Adds one item row of a result file to page iPage: the thumbnail joins imgStdList, the raw
+    ''' record goes into pSearchImgTbl(iPage) and the item is shown in the image list.
+    ''' </summary>
+    Private Sub AddSearchItem(ByVal sRec As String, ByVal iPage As Integer, ByVal strFldr As String, ByRef jj As Integer, ByVal wWebClinet As Net.WebClient)
+        Dim ss() As String = sRec.Split(vbTab)
+
+        ' Relative image paths get the search host prefixed; a blank
+        ' image path becomes the placeholder image.
+        If ss(2).Trim = "" Then
+            ss(2) = "/imgs/no_image.gif"
+        End If
+        If ss(2).IndexOf("http") < 0 Then
+            ss(2) = "https://www.shopfinder.example" & ss(2)
+        End If
+
+        Try
+            ' Files are numbered by jj, which counts only added items,
+            ' e.g. Std00000.imag, Std00001.imag.
+            Dim wFile As String = strFldr & "\" & "Std" & Format(jj, "00000") & ".imag"
+            Dim wErrFlag As Boolean = False
+            Dim wImage, wThumbnail As Image
+            ' A first download or load failure swaps in the placeholder
+            ' image and tries once more; a second failure rethrows and
+            ' ends the whole result display.
+            Do
+                Try
+                    Call wWebClinet.DownloadFile(ss(2), wFile)
+                    wImage = Image.FromFile(wFile)
+                    Exit Do
+                Catch ex3 As Exception
+                    Call PrintLog(ex3.ToString())
+                    If wErrFlag Then
+                        Throw ex3
+                    Else
+                        wErrFlag = True
+                        ss(2) = "https://www.shopfinder.example/imgs/no_image.gif"
+                    End If
+                End Try
+            Loop
+            wThumbnail = Me.createThumbnail(wImage, imgStdList.ImageSize.Width, imgStdList.ImageSize.Height)
+
+            'Stamp合成
+            Dim wIdxStamp As Integer = -1
+            Dim g As Graphics
+            Try
+                ' The index picks the shop stamp by position in imgStamp,
+                ' chosen from the image host.
+                If ss(2).IndexOf("yimg.jp") >= 0 Then                  'ヤフー
+                    wIdxStamp = 1
+                ElseIf ss(2).IndexOf("rakuten.co.jp") >= 0 Then        '楽天
+                    wIdxStamp = 2
+                ElseIf ss(2).IndexOf("amazon.com") >= 0 Then           'Amazon
+                    wIdxStamp = 0
+                End If
+
+                If wIdxStamp >= 0 Then
+
+                    Dim wAtt As New Imaging.ImageAttributes
+                    If wIdxStamp = 0 Then
+                        ' The colour key makes the stamp's near-white (230
+                        ' to 255) or, for the other stamps, near-black (0 to
+                        ' 25) pixels transparent, so only the mark covers
+                        ' the thumbnail.
+                        wAtt.SetColorKey(Color.FromArgb(230, 230, 230), Color.FromArgb(255, 255, 255))
+                    Else
+                        wAtt.SetColorKey(Color.FromArgb(0, 0, 0), Color.FromArgb(25, 25, 25))
+                    End If
+                    Dim wStamp As Image = imgStamp.Images(wIdxStamp)
+
+
+                    g = Graphics.FromImage(wThumbnail)
+                    Dim rect As New Rectangle(0, 0, imgStamp.ImageSize.Width, imgStamp.ImageSize.Height)
+                    g.DrawImage(wStamp, rect, 0, 0, imgStamp.ImageSize.Width, imgStamp.ImageSize.Height, GraphicsUnit.Pixel, wAtt)
+                End If
+            Catch ex2 As Exception
+            End Try
+
+            '標準リストに表示
+            imgStdList.Images.Add(wThumbnail)
+            ' One index ties the ImageList entry, the list view item's
+            ' image and the key in pSearchImgTbl(iPage), which keeps the raw
+            ' TSV record. The search's own file fills page 0.
+            Dim idxStd As Integer = imgStdList.Images.Count - 1
+            pSearchImgTbl(iPage).Add(idxStd, sRec)
+
+            '画像リストに登録
+            ShowSearchItem(idxStd, sRec)
+            jj = jj + 1
+
+            'オブジェクトの解放
+            wImage.Dispose()
+            wThumbnail.Dispose()
+            If wIdxStamp >= 0 And Not (g Is Nothing) Then
+                g.Dispose()
+            End If
+
+        Catch ex As Exception
+            Throw ex
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Shows one item record of pSearchImgTbl in the image list, with the thumbnail idxStd.
+    ''' </summary>
+    Private Sub ShowSearchItem(ByVal idxStd As Integer, ByVal sRec As String)
+        Dim ss() As String = sRec.Split(vbTab)
+
+        ' Relative item links get the search host prefixed.
+        If ss(1).IndexOf("http") < 0 Then
+            ss(1) = "https://www.shopfinder.example" & ss(1)
+        End If
+
+        '画像リストに登録
+        Dim wLvwImg As ListViewItem = lvwSearchImages.Items.Add(ss(3), idxStd)
+        wLvwImg.Tag = ss(1)
+
+        ' Records whose first field is 16 characters starting with
+        ' "BST" are highlighted.
+        If ss(0).Length = 16 AndAlso ss(0).Substring(0, 3) = "BST" Then
+            wLvwImg.BackColor = Color.LemonChiffon
+        End If
+        wLvwImg = Nothing
+    End Sub
+#End Region
+
+#Region "ページ：移動"
+    ''' <summary>
+    ''' Moves the image list one page forward or back. A page not read yet is read from the
+    ''' server's result file N_p.tsv, which the search left there.
+    ''' </summary>
+    Private Sub btnFwd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFwd.Click, btnPrev.Click
+        Try
+            Me.Cursor = Cursors.WaitCursor
+
+            Dim wPage As Integer = Val(txtPage.Text) + IIf(sender Is btnPrev, -1, 1)
+            If wPage < 1 Or wPage > pSearchImgTbl.Length Then Exit Sub
+
+            lvwSearchImages.Items.Clear()
+            If pSearchImgTbl(wPage - 1) Is Nothing Then
+                '未取得のページ：検索結果(NAVIファイル)を読み込む
+                pSearchImgTbl(wPage - 1) = New SortedList
+                Dim wWebClinet As New Net.WebClient
+                Dim bfTsv() As Byte = wWebClinet.DownloadData("https://www.shopfinder.example/navi/" & pNaviFile & "_" & wPage & ".tsv")
+                Dim jj As Integer = imgStdList.Images.Count
+                For Each sRec As String In System.Text.Encoding.GetEncoding("EUC-JP").GetString(bfTsv).Replace(vbCr, "").Split(CChar(vbLf))
+                    If sRec.Split(vbTab).Length = 6 Then AddSearchItem(sRec, wPage - 1, gAppDir & "\image", jj, wWebClinet)
+                Next sRec
+            Else
+                For Each wEntry As DictionaryEntry In pSearchImgTbl(wPage - 1)
+                    ShowSearchItem(wEntry.Key, wEntry.Value)
+                Next wEntry
+            End If
+
+            txtPage.Text = wPage
+            btnPrev.Enabled = wPage > 1
+            btnFwd.Enabled = wPage < pSearchImgTbl.Length
+        Catch ex As Exception
+            Call PrintLog("btnFwd_Click error. " & vbCrLf & ex.ToString & vbCrLf & ex.Message & vbCrLf & ex.StackTrace)
+        Finally
+            Me.Cursor = Cursors.Default
+        End Try
+    End Sub
+#End Region
+
 #Region "メモ保存：押下"
-    Private Sub btnMemo_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnMemo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnMemo.Click, mniTask_Memo.Click
 
         Try
             Me.Cursor = Cursors.WaitCursor
@@ -551,6 +614,165 @@ Partial Public Class frmMain
             ' out with category 0.
             pClass_bef = 0
         Catch ex As Exception
+        End Try
+    End Sub
+#End Region
+
+#Region "履歴"
+    ''' <summary>
+    ''' 検索履歴ファイル保存：btnSearch_Click と同じ5列(キーワード, 日時, URL, 名称, 標準画像)
+    ''' </summary>
+    Private Sub SaveKeywordHistory()
+        Dim oWriter As New IO.StreamWriter(gAppDir & "\Keyword.history", False, System.Text.Encoding.GetEncoding("Shift_JIS"))
+        Try
+            For Each wLvwItem As ListViewItem In lvwSearch.Items
+                Dim wStd As String = ""
+                If pStdImages(wLvwItem.SubItems(2).Text) IsNot Nothing Then
+                    wStd = CStr(pStdImages(wLvwItem.SubItems(2).Text))
+                End If
+                oWriter.WriteLine(wLvwItem.Text & (vbTab) & wLvwItem.Tag & (vbTab) & wLvwItem.SubItems(2).Text & (vbTab) & wLvwItem.SubItems(1).Text & (vbTab) & wStd)
+            Next wLvwItem
+        Finally
+            oWriter.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The history lists share the context menu; SourceControl is the list it was opened on.
+    ''' </summary>
+    Private Sub mniHistory_Memo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mniHistory_Memo.Click
+        Dim lvw As ListView = mnuHistory.SourceControl
+        If lvw.SelectedItems.Count = 0 Then Exit Sub
+        txtKeyword.Text = lvw.SelectedItems(0).Text
+        btnMemo_Click(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' Deletes the checked rows, or the selected row when none is checked, and rewrites the file.
+    ''' </summary>
+    Private Sub mniHistory_Delete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mniHistory_Delete.Click
+        Try
+            Dim lvw As ListView = mnuHistory.SourceControl
+            Dim wItems As New ArrayList(lvw.CheckedItems)
+            If wItems.Count = 0 Then wItems.AddRange(lvw.SelectedItems)
+            For Each wLvwItem As ListViewItem In wItems
+                lvw.Items.Remove(wLvwItem)
+            Next wLvwItem
+
+            If lvw Is lvwSearch Then
+                SaveKeywordHistory()
+            Else
+                'MEMO履歴ファイル保存
+                Dim oWriter As New IO.StreamWriter(gAppDir & "\Memo.history", False, System.Text.Encoding.GetEncoding("Shift_JIS"))
+                Try
+                    For Each wLvwItem As ListViewItem In lvwMemo.Items
+                        oWriter.WriteLine(wLvwItem.Text & (vbTab) & wLvwItem.Tag)
+                    Next wLvwItem
+                Finally
+                    oWriter.Close()
+                End Try
+            End If
+        Catch ex As Exception
+            Call PrintLog("mniHistory_Delete_Click error. " & vbCrLf & ex.ToString & vbCrLf & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' ダハナビ：選択した商品を開き、直前の検索キーワードの履歴に名称・URL・標準画像を記録する
+    ''' </summary>
+    Private Sub btnCostHikaku_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCostHikaku.Click
+        Try
+            If lvwSearchImages.SelectedItems.Count = 0 Then
+                Process.Start(COST_HIKAKU)
+                Exit Sub
+            End If
+
+            Dim wLvwImg As ListViewItem = lvwSearchImages.SelectedItems(0)
+            Dim wUrl As String = wLvwImg.Tag
+            Process.Start(wUrl)
+
+            For Each wLvwItem As ListViewItem In lvwSearch.Items
+                If wLvwItem.Text = pKeyword_bef Then
+                    wLvwItem.SubItems(1).Text = wLvwImg.Text
+                    wLvwItem.SubItems(2).Text = wUrl
+
+                    ' The image folder is emptied by each search, so the standard image is kept
+                    ' beside the history file.
+                    Dim wFile As String = gAppDir & "\Std" & Format(Now, "yyyyMMddHHmmssfff") & ".png"
+                    imgStdList.Images(wLvwImg.ImageIndex).Save(wFile, Imaging.ImageFormat.Png)
+                    pStdImages(wUrl) = wFile
+                    Exit For
+                End If
+            Next wLvwItem
+
+            SaveKeywordHistory()
+        Catch ex As Exception
+            Call PrintLog("btnCostHikaku_Click error. " & vbCrLf & ex.ToString & vbCrLf & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Shows the standard image of the row under the pointer beside it; pStdImage holds the URL
+    ''' whose image is shown, so moving within the row does not load it again.
+    ''' </summary>
+    Private Sub lvwSearch_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvwSearch.MouseMove
+        Try
+            Dim wLvwItem As ListViewItem = lvwSearch.GetItemAt(e.X, e.Y)
+            If wLvwItem Is Nothing OrElse pStdImages(wLvwItem.SubItems(2).Text) Is Nothing Then
+                common_MouseMove(sender, e)
+                Exit Sub
+            End If
+
+            Dim wUrl As String = wLvwItem.SubItems(2).Text
+            If pStdImage <> wUrl Then
+                picStdImage.Image = Image.FromFile(pStdImages(wUrl))
+                pStdImage = wUrl
+            End If
+            picStdImage.Location = New Point(lvwSearch.Left + e.X + 16, lvwSearch.Top + e.Y + 16)
+            picStdImage.Visible = True
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' 売れ筋：ツリーで選択したジャンルのランキングを開く(全てのジャンル・未選択は 0)
+    ''' </summary>
+    Private Sub btnRanking_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRanking.Click
+        Try
+            Dim wClass As String = "0"
+            If tvwSearchClass.SelectedNode IsNot Nothing Then wClass = tvwSearchClass.SelectedNode.Tag
+            Process.Start("https://www.shopfinder.example/ranking/?category=" & wClass)
+        Catch ex As Exception
+            Call PrintLog("btnRanking_Click error. " & vbCrLf & ex.ToString & vbCrLf & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' 仕様の対比：チェックした商品(URL のある行)が2つ以上なら対比ページを開く
+    ''' </summary>
+    Private Sub btnSpecComp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSpecComp.Click, mniHistory_SpecComp.Click
+        Try
+            Dim wUrl As String = COST_HIKAKU & "/compare.html"
+            Dim wCount As Integer = 0
+            For Each wLvwItem As ListViewItem In lvwSearch.CheckedItems
+                If wLvwItem.SubItems(2).Text <> "" Then
+                    wUrl &= IIf(wCount = 0, "?", "&") & "url=" & System.Web.HttpUtility.UrlEncode(System.Text.Encoding.GetEncoding("EUC-JP").GetBytes(wLvwItem.SubItems(2).Text))
+                    wCount += 1
+                End If
+            Next wLvwItem
+
+            If wCount < 2 Then
+                Dim frm As New frmNotSelect
+                frm.lblMsg.Text = "仕様を対比する商品を２つ以上チェックしてください。"
+                If frm.ShowDialog(Me) = DialogResult.Abort Then
+                    Process.Start("https://www.shop-tool.example/software/help.html")
+                End If
+                frm.Dispose()
+            Else
+                Process.Start(wUrl)
+            End If
+        Catch ex As Exception
+            Call PrintLog("btnSpecComp_Click error. " & vbCrLf & ex.ToString & vbCrLf & ex.Message & vbCrLf & ex.StackTrace)
         End Try
     End Sub
 #End Region

@@ -128,7 +128,8 @@ Partial Public Class frmMain
                 If System.IO.File.Exists(hHisFile) Then
 
                     ' Each tab-separated line holds columns 0 to 4; column 1 must parse as a date.
-                    ' A bad date ends reading, and the items loaded so far remain.
+                    ' A bad date ends reading before its row is added, and the items loaded so far
+                    ' remain.
                     Dim sReader As StreamReader = New System.IO.StreamReader(hHisFile, System.Text.Encoding.GetEncoding("Shift_JIS"))
                     Try
                         Do While 1 = 1
@@ -140,8 +141,9 @@ Partial Public Class frmMain
                             Dim columns() As String = curLine.Split(ControlChars.Tab)
 
                             If columns.Length > 1 Then
+                                Dim wDate As Date = CDate(columns(1))
                                 Dim item As ListViewItem = lvwSearch.Items.Add(columns(0))
-                                item.Tag = CDate(columns(1))
+                                item.Tag = wDate
 
 
                                 ' Column 3 is added before column 2, so the list shows 0, 3, 2,
@@ -224,9 +226,10 @@ Partial Public Class frmMain
                             Dim columns() As String = curLine.Split(ControlChars.Tab)
 
                             If columns.Length > 1 Then
+                                Dim wDate As Date = CDate(columns(1))
                                 With lvwMemo.Items.Add(columns(0))
 
-                                    .Tag = CDate(columns(1))
+                                    .Tag = wDate
 
                                     .SubItems.Add("'" + Format(CDate(columns(1).Trim), FORMAT_DSPDATE))
 
@@ -395,7 +398,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Moving over these controls hides an open preview and clears pStdImage.
     ''' </summary>
-    Private Sub common_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles chkCopy.MouseMove, btnPrev.MouseMove, btnFwd.MouseMove, txtPage.MouseMove, pnlPages.MouseMove
+    Private Sub common_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles chkCopy.MouseMove, btnPrev.MouseMove, btnFwd.MouseMove, txtPage.MouseMove, pnlPages.MouseMove, lvwSearchImages.MouseMove, splResult.MouseMove
         Try
             If picStdImage.Visible Then
                 picStdImage.Image = Nothing

@@ -17,6 +17,19 @@ Module mdlMain
 
     Public NextHandle As IntPtr
 
+    Public Declare Function SetClipboardViewer Lib "user32.dll" Alias _
+    "SetClipboardViewer" (ByVal hWndNewViewer As IntPtr) As IntPtr
+
+    Public Declare Function ChangeClipboardChain Lib "user32.dll" Alias _
+    "ChangeClipboardChain" (ByVal hWndRemove As IntPtr, _
+                     ByVal hWndNewNext As IntPtr) As Boolean
+
+    Public Declare Function SendMessage Lib "user32.dll" Alias _
+    "SendMessage" (ByVal hWnd As IntPtr, _
+                   ByVal MSG As Integer, _
+                   ByVal wParam As IntPtr, _
+                   ByVal lParam As IntPtr) As Integer
+
     Public gMacAddress As String
 
     Public gVersion As Version
@@ -135,9 +148,10 @@ Module mdlMain
         bRestart = False
         bShowWindow = False
 
-        ' Element 0 is the executable path. Only the exact upper-case words SHOW and HIDE match,
-        ' and SHOW wins over HIDE.
+        ' Element 0 is the executable path. Only the exact upper-case words SHOW, HIDE and DEBUG
+        ' match, and SHOW wins over HIDE.
         Dim cmds As String() = System.Environment.GetCommandLineArgs()
+        Dim bDebug As Boolean = False
 
         For Each CmdStr As String In cmds
             If CmdStr = "SHOW" Then '再起動モード
@@ -145,13 +159,20 @@ Module mdlMain
                 bShowWindow = True
             ElseIf CmdStr = "HIDE" Then
                 bRestart = True
+            ElseIf CmdStr = "DEBUG" Then 'デバッグ用ウィンドウ
+                bDebug = True
             End If
         Next CmdStr
 
-        Dim MainFrm As New frmMain
+        If bDebug Then
+            ' The debug window takes the place of frmMain; closing it ends the program.
+            Application.Run(New frmDebugMain)
+        Else
+            Dim MainFrm As New frmMain
 
-        ' フォームの表示を開始する
-        Application.Run()
+            ' フォームの表示を開始する
+            Application.Run()
+        End If
 
         ' The mutex is released before the restart so the new process can take it.
         AppMutex.ReleaseMutex()
@@ -271,6 +292,76 @@ Module mdlMain
         End Try
     End Sub
 
+
+    ''' <summary>
+    ''' クリップボードの文字列を取得する
+    ''' </summary>
+    Public Function GetClipboardText() As String
+        ' Another program can hold the clipboard open. Reading is retried up to 10
+        ' times, 100 ms apart, so it waits about 1 second at most.
+        Dim loopCnt As Integer = 0
+        Dim strClip As String = ""
+
+        'クリップボードから内容を取得
+        Do While loopCnt < 10
+            Try
+                Dim iData As System.Windows.Forms.IDataObject
+                iData = System.Windows.Forms.Clipboard.GetDataObject()
+                If iData.GetDataPresent(DataFormats.Text) Then
+                    strClip = iData.GetData(DataFormats.Text)
+                    ' This flattens the text to one line: CR is dropped, and LF and
+                    ' tab become spaces. For example "a\r\nb\tc" becomes "a b c".
+                    strClip = strClip.Replace(vbCr, "").Replace(vbLf, " ").Replace(vbTab, " ")
+                End If
+                Exit Do
+            Catch ex As Exception
+                loopCnt += 1
+                Threading.Thread.Sleep(100)
+            End Try
+        Loop
+
+        Return strClip
+    End Function
+
+    ''' <summary>
+    ''' 終了すべきアプリ(ShutdownApps)のプロセスをすべて閉じる
+    ''' </summary>
+    Public Sub CloseShutdownApps()
+        If mdlMain.ShutdownApps IsNot Nothing AndAlso mdlMain.ShutdownApps.Length > 0 Then
+            Dim s As String
+            Dim procName As String
+            Dim proc As Diagnostics.Process
+
+            For Each s In mdlMain.ShutdownApps
+
+                ' GetProcessesByName takes a bare name, so "C:\x\foo.exe" becomes "foo". Every
+                ' running process with that name is closed, not only the ones this program
+                ' started.
+                procName = System.IO.Path.GetFileNameWithoutExtension(s)
+
+                Dim apps() As Diagnostics.Process = Diagnostics.Process.GetProcessesByName(procName)
+                For Each proc In apps
+                    '正常終了
+                    Try
+                        ' Asks politely first and allows each process up to 2 seconds to exit.
+                        proc.CloseMainWindow()
+                        proc.WaitForExit(2000)
+                    Catch excp As Exception
+                        PrintLog(proc.ProcessName & " の[CloseMainWindow]に失敗しました" & vbNewLine & excp.ToString)
+                    End Try
+                    '最後の手段として強制終了
+                    If Not proc.HasExited Then
+                        Try
+                            proc.Kill()
+                            proc.WaitForExit(2000)
+                        Catch excp As Exception
+                            PrintLog(proc.ProcessName & " の[Kill]に失敗しました" & vbNewLine & excp.ToString)
+                        End Try
+                    End If
+                Next
+            Next
+        End If
+    End Sub
 
     Public Function PrintLog(ByVal Msg As String) As Boolean
         Try
