@@ -53,7 +53,7 @@ test)
     start_server
     status=0
     mono "$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
-        tests/bin/Debug/net48/JalnoDor.Tests.dll -parallel none -noshadow || status=$?
+        tests/bin/Debug/net48/JalnoDor.Tests.dll -parallel none -noshadow "${@:2}" || status=$?
     rm -rf "$data"
     exit $status
     ;;

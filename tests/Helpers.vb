@@ -64,12 +64,12 @@ Module Helpers
         Return False
     End Function
 
-    ''' <summary>Runs act on the next open form of type T from a timer, for modal dialogs.</summary>
+    ''' <summary>Runs act on the next shown form of exactly type T from a timer, for modal dialogs.</summary>
     Sub OnDialog(Of T As Form)(act As Action(Of T))
         Dim tm As New Timer With {.Interval = 200}
         AddHandler tm.Tick, Sub()
                                 For Each frm As Form In Application.OpenForms
-                                    If TypeOf frm Is T AndAlso frm.Visible Then
+                                    If frm.GetType() Is GetType(T) AndAlso frm.Visible Then
                                         tm.Stop()
                                         act(DirectCast(frm, T))
                                         Exit For
@@ -93,6 +93,19 @@ Module Helpers
     Function EucJp(s As String) As String
         Return Web.HttpUtility.UrlEncode(Text.Encoding.GetEncoding("EUC-JP").GetBytes(s))
     End Function
+
+    ''' <summary>Raises an event through its protected On... method, as the event's source does.</summary>
+    Sub Raise(source As Object, method As String, e As EventArgs)
+        source.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(source, {e})
+    End Sub
+
+    ''' <summary>
+    ''' Opens the history lists' context menu on lvw as a right click does: Mono's ContextMenu keeps
+    ''' that control in src_control (Show itself runs a modal menu loop).
+    ''' </summary>
+    Sub MenuOn(frm As frmMain, lvw As ListView)
+        GetType(ContextMenu).GetField("src_control", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frm.mnuHistory, lvw)
+    End Sub
 
     ''' <summary>A private field of frmMain.</summary>
     Function Field(frm As frmMain, name As String) As Object
