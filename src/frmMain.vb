@@ -146,6 +146,7 @@ Partial Public Class frmMain
         pClipFirst = True
         NextHandle = SetClipboardViewer(Me.Handle)
     End Sub
+
 #Region "クリップボード監視"
     Private Const WM_DRAWCLIPBOARD As Integer = &H308
     Private Const WM_CHANGECBCHAIN As Integer = &H30D

@@ -60,9 +60,7 @@ Public Class ClipboardTests
     <Fact>
     Public Sub StoppedStartCopiesNothing()
         NewAppDir()
-        gSettings = New clsSettings With {.AutoStart = False}
-        SaveJalnoDorSettings()
-        gSettings = Nothing
+        WriteSettings(New clsSettings With {.AutoStart = False})
         Dim frm As frmMain = StartMain()
         Try
             Copy("起動後の語")

@@ -6,8 +6,7 @@ Public Class DebugTests
         NewAppDir()
         gAppDir = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\Galrolix\JalnoDor"
         Directory.CreateDirectory(gAppDir)
-        gSettings = New clsSettings With {.Width = 420, .Height = 160, .TopMost = False}
-        SaveJalnoDorSettings()
+        WriteSettings(New clsSettings With {.Width = 420, .Height = 160, .TopMost = False})
         ClipboardTests.Copy("起動前の語", 0)
 
         Dim frm As New frmDebugMain

@@ -19,6 +19,13 @@ Module Helpers
         Return gAppDir
     End Function
 
+    ''' <summary>Writes the settings file of the data folder.</summary>
+    Sub WriteSettings(settings As clsSettings)
+        gSettings = settings
+        SaveJalnoDorSettings()
+        gSettings = Nothing
+    End Sub
+
     ''' <summary>Reads the settings and creates frmMain, as main does.</summary>
     Function StartMain() As frmMain
         gVersion = GetType(frmMain).Assembly.GetName().Version

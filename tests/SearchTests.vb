@@ -141,9 +141,7 @@ Public Class SearchTests
     <Fact>
     Public Sub HistoryKeepsOneRowPerKeywordAndAtMostMaxResult()
         NewAppDir()
-        gSettings = New clsSettings With {.MaxResult = 2}
-        SaveJalnoDorSettings()
-        gSettings = Nothing
+        WriteSettings(New clsSettings With {.MaxResult = 2})
         WriteShiftJis("Keyword.history",
                       "テレビ" & vbTab & "2026/12/02 10:00:00" & vbTab & vbTab & vbTab,
                       "カメラ" & vbTab & "2026/12/01 10:00:00" & vbTab & "https://www.shopfinder.example/item/X" & vbTab & "品名" & vbTab)

@@ -3,9 +3,7 @@ Public Class StartTests
     <Fact>
     Public Sub StartShowsBothHistoriesInOrder()
         NewAppDir()
-        gSettings = New clsSettings With {.AutoStart = False}
-        SaveJalnoDorSettings()
-        gSettings = Nothing
+        WriteSettings(New clsSettings With {.AutoStart = False})
         WriteShiftJis("Keyword.history",
                       "カメラ" & vbTab & "2026/12/01 10:20:30" & vbTab & "http://www.cost-hikaku.com/item/1" & vbTab & "デジカメA" & vbTab,
                       "テレビ" & vbTab & "2026/11/30 09:05:00" & vbTab & vbTab & vbTab,
