@@ -156,8 +156,10 @@ class Handler(BaseHTTPRequestHandler):
 
 
 def make_cert(cert, key):
+    # Mono's trust store names a certificate by its subject, so each new one gets its own.
+    subject = "/CN=JalnoDor stub server " + os.urandom(4).hex()
     subprocess.run(["openssl", "req", "-x509", "-newkey", "rsa:2048", "-nodes", "-sha256",
-                    "-days", "7300", "-keyout", key, "-out", cert, "-subj", "/CN=JalnoDor stub server",
+                    "-days", "7300", "-keyout", key, "-out", cert, "-subj", subject,
                     "-addext", "basicConstraints=critical,CA:TRUE",
                     "-addext", "subjectAltName=" + ",".join("DNS:" + h for h in HOSTS)],
                    check=True, stdout=subprocess.DEVNULL, stderr=subprocess.DEVNULL)
