@@ -641,10 +641,14 @@ Partial Public Class frmMain
     ''' The history lists share the context menu; SourceControl is the list it was opened on.
     ''' </summary>
     Private Sub mniHistory_Memo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mniHistory_Memo.Click
-        Dim lvw As ListView = mnuHistory.SourceControl
-        If lvw.SelectedItems.Count = 0 Then Exit Sub
-        txtKeyword.Text = lvw.SelectedItems(0).Text
-        btnMemo_Click(sender, e)
+        Try
+            Dim lvw As ListView = mnuHistory.SourceControl
+            If lvw.SelectedItems.Count = 0 Then Exit Sub
+            txtKeyword.Text = lvw.SelectedItems(0).Text
+            btnMemo_Click(sender, e)
+        Catch ex As Exception
+            Call PrintLog("mniHistory_Memo_Click error. " & vbCrLf & ex.ToString & vbCrLf & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
     End Sub
 
     ''' <summary>
