@@ -604,7 +604,6 @@ Partial Public Class frmMain
             ' Setting SelectedNode while btnSearch_Click rebuilds the tree raises AfterSelect, and
             ' pSearchBtn stops that from starting a nested search.
             If Me.pSearchBtn Then Exit Sub
-            If pClass_bef = e.Node.Tag Then Exit Sub
             pClass_bef = e.Node.Tag
             ' The tree's Tag holds the keyword that built the tree, so picking a genre searches
             ' that keyword again even if the text box was edited since.

@@ -69,6 +69,11 @@ Public Class SearchTests
             Assert.Equal("家電", frm.tvwSearchClass.SelectedNode.Parent.Text)
             Assert.Equal({"カメラ付きテレビ H32", "テレビ会議カメラ J9"}, Captions(frm))
             Assert.False(frm.btnFwd.Enabled)
+
+            ' The root after a genre searches all genres again.
+            frm.tvwSearchClass.SelectedNode = frm.tvwSearchClass.Nodes(0)
+            Assert.Contains("&category=0&", BrowserLog().Last())
+            Assert.Equal("全てのジャンル", frm.tvwSearchClass.SelectedNode.Text)
         Finally
             CloseMain(frm)
         End Try
