@@ -33,8 +33,8 @@ Public Class frmDebugMain
     Private Const POPUP_DSPMSG_LEN As Integer = 40                          'ポップアップヘルプ時の表示Byte数
 
     ''' <summary>
-    ''' Stays True until the first non-blank text arrives, so the clipboard content present at
-    ''' registration is never shown.
+    ''' Stays True until the first notice, which registration sends, so the clipboard content
+    ''' present at registration is never shown.
     ''' </summary>
     Private pClipFirst As Boolean = True
     Private pKeyword_bef As String = ""                                     '直前のキーワード保持用
@@ -119,9 +119,9 @@ Public Class frmDebugMain
                             Me.lblClipBoard.Text = strClip
                         End If
 
-                        Me.pClipFirst = False
-
                     End If
+
+                    Me.pClipFirst = False
 
                     ' Every viewer must pass the notice on, or windows later in the chain never
                     ' see clipboard changes.
