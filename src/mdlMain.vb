@@ -58,6 +58,10 @@ Module mdlMain
             Return
         End If
 
+        ' アプリケーションデータフォルダを取得する
+        ' 「C:\Documents and Settings\(ユーザ名)\Application Data」が取得できる
+        LoadAppDataPath()
+
         Try
 
             Dim ass As System.Reflection.Assembly
@@ -110,10 +114,6 @@ Module mdlMain
         Catch ex As Exception
 
         End Try
-
-        ' アプリケーションデータフォルダを取得する
-        ' 「C:\Documents and Settings\(ユーザ名)\Application Data」が取得できる
-        LoadAppDataPath()
 
         ' 設定ファイルを読み込む
         GetJalnoDorSettings()
