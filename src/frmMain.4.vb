@@ -373,7 +373,7 @@ Partial Public Class frmMain
 
         Dim tn As New Bitmap(w, h) 'イメージを設定してるのでサムネイル生成後のイメージは、小ちゃくなっているので、ここで縮小画像のサイズを設定する必要がある
         Dim g As Graphics = Graphics.FromImage(tn)
-        g.FillRectangle(New SolidBrush(Color.White), 0, 0, w, h)
+        g.FillRectangle(Brushes.White, 0, 0, w, h)
         Dim heightRatio As Double
         Dim widthRatio As Double
         widthRatio = CDbl(w) / CDbl(image.Width)
