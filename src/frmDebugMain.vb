@@ -3,19 +3,6 @@ Imports System.Web.HttpUtility
 
 Public Class frmDebugMain
 
-    Private Declare Function SetClipboardViewer Lib "user32.dll" Alias _
-    "SetClipboardViewer" (ByVal hWndNewViewer As IntPtr) As IntPtr
-
-    Private Declare Function ChangeClipboardChain Lib "user32.dll" Alias _
-    "ChangeClipboardChain" (ByVal hWndRemove As IntPtr, _
-                     ByVal hWndNewNext As IntPtr) As Boolean
-
-    Private Declare Function SendMessage Lib "user32.dll" Alias _
-    "SendMessage" (ByVal hWnd As IntPtr, _
-                   ByVal MSG As Integer, _
-                   ByVal wParam As IntPtr, _
-                   ByVal lParam As IntPtr) As Integer
-
     ''' <summary>
     ''' Windows sends this when the clipboard content changes, and once right after
     ''' SetClipboardViewer registers this window.
