@@ -188,7 +188,7 @@ Partial Public Class frmMain
                 End Try
 
                 Try
-                    Dim wWebClinet As New Net.WebClient
+                    Dim wWebClient As New Net.WebClient
                     Dim ii, jj As Integer
                     ' Polls up to 30 times at 2 s intervals, about 60 s in all, until the server
                     ' has written the .end file; a successful parse leaves through the Exit For
@@ -197,10 +197,10 @@ Partial Public Class frmMain
                         Threading.Thread.Sleep(2000)
                         Try
                             '.endファイル読込
-                            Dim bfEndFile() As Byte = wWebClinet.DownloadData(strEndFile)
+                            Dim bfEndFile() As Byte = wWebClient.DownloadData(strEndFile)
 
                             'keyword.in読込
-                            Dim bfTsv() As Byte = wWebClinet.DownloadData(strTsvFile)
+                            Dim bfTsv() As Byte = wWebClient.DownloadData(strTsvFile)
 
                             '標準:画像ファイル取得
                             Dim sTsv As String = System.Text.Encoding.GetEncoding("EUC-JP").GetString(bfTsv)
@@ -228,11 +228,11 @@ Partial Public Class frmMain
                                 Dim ss() As String = sRec.Split(vbTab)
                                 If ss.Length <> 6 Then
                                     If ss(0).Length > 5 AndAlso ss(0).Substring(0, 5) = "PAGE:" Then
-                                        Dim pPage As Integer = Val(ss(0).Substring(5))
+                                        Dim wPage As Integer = Val(ss(0).Substring(5))
                                         ' Grows the table to n pages while keeping page 0. For
                                         ' example, PAGE:3 gives indices 0 to 2, and 1 and 2 stay
                                         ' Nothing until filled.
-                                        ReDim Preserve pSearchImgTbl(pPage - 1)
+                                        ReDim Preserve pSearchImgTbl(wPage - 1)
                                     ElseIf ss(0).Length > 5 AndAlso ss(0).Substring(0, 5) = "CATE:" Then
                                         ' Id 0 is skipped because the root node already stands for
                                         ' it with Tag 0.
@@ -283,7 +283,7 @@ Partial Public Class frmMain
 
                                 End If
 
-                                AddSearchItem(sRec, 0, strFldr, jj, wWebClinet)
+                                AddSearchItem(sRec, 0, strFldr, jj, wWebClient)
 
                             Next sRec
 
@@ -335,7 +335,7 @@ Partial Public Class frmMain
     ''' Adds one item row of a result file to page iPage: the thumbnail joins imgStdList, the raw
     ''' record goes into pSearchImgTbl(iPage) and the item is shown in the image list.
     ''' </summary>
-    Private Sub AddSearchItem(ByVal sRec As String, ByVal iPage As Integer, ByVal strFldr As String, ByRef jj As Integer, ByVal wWebClinet As Net.WebClient)
+    Private Sub AddSearchItem(ByVal sRec As String, ByVal iPage As Integer, ByVal strFldr As String, ByRef jj As Integer, ByVal wWebClient As Net.WebClient)
         Dim ss() As String = sRec.Split(vbTab)
 
         ' Relative image paths get the search host prefixed; a blank
@@ -358,7 +358,7 @@ Partial Public Class frmMain
             ' ends the whole result display.
             Do
                 Try
-                    Call wWebClinet.DownloadFile(ss(2), wFile)
+                    Call wWebClient.DownloadFile(ss(2), wFile)
                     wImage = Image.FromFile(wFile)
                     Exit Do
                 Catch ex3 As Exception
@@ -473,11 +473,11 @@ Partial Public Class frmMain
             If pSearchImgTbl(wPage - 1) Is Nothing Then
                 '未取得のページ：検索結果(NAVIファイル)を読み込む
                 pSearchImgTbl(wPage - 1) = New SortedList
-                Dim wWebClinet As New Net.WebClient
-                Dim bfTsv() As Byte = wWebClinet.DownloadData("https://www.shopfinder.example/navi/" & pNaviFile & "_" & wPage & ".tsv")
+                Dim wWebClient As New Net.WebClient
+                Dim bfTsv() As Byte = wWebClient.DownloadData("https://www.shopfinder.example/navi/" & pNaviFile & "_" & wPage & ".tsv")
                 Dim jj As Integer = imgStdList.Images.Count
                 For Each sRec As String In System.Text.Encoding.GetEncoding("EUC-JP").GetString(bfTsv).Replace(vbCr, "").Split(CChar(vbLf))
-                    If sRec.Split(vbTab).Length = 6 Then AddSearchItem(sRec, wPage - 1, gAppDir & "\image", jj, wWebClinet)
+                    If sRec.Split(vbTab).Length = 6 Then AddSearchItem(sRec, wPage - 1, gAppDir & "\image", jj, wWebClient)
                 Next sRec
             Else
                 For Each wEntry As DictionaryEntry In pSearchImgTbl(wPage - 1)

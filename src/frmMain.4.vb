@@ -338,11 +338,11 @@ Partial Public Class frmMain
             ' value.
             Dim searcher As New ManagementObjectSearcher( _
                 "SELECT * FROM Win32_NetworkAdapterConfiguration WHERE MACAddress is not null")
-            Dim browser As ManagementObjectCollection = searcher.Get()
+            Dim adapters As ManagementObjectCollection = searcher.Get()
 
-            For Each envVar As ManagementObject In browser
-                If CType(envVar.Item("IPEnabled"), Boolean) Then
-                    gMacAddress = CType(envVar.Item("MacAddress"), String)
+            For Each adapter As ManagementObject In adapters
+                If CType(adapter.Item("IPEnabled"), Boolean) Then
+                    gMacAddress = CType(adapter.Item("MacAddress"), String)
                     Exit For
                 End If
             Next

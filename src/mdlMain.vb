@@ -125,13 +125,13 @@ Module mdlMain
             gSettings.HideMode = False
             SaveJalnoDorSettings()
 
-            Dim regsitryKey As RegistryKey
-            regsitryKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
+            Dim registryKey As RegistryKey
+            registryKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
             Try
-                Dim server As String
-                server = DirectCast(regsitryKey.GetValue(Application.ProductName), String)
-                If Not server Is Nothing Then
-                    regsitryKey.DeleteValue(Application.ProductName)
+                Dim regResult As String
+                regResult = DirectCast(registryKey.GetValue(Application.ProductName), String)
+                If Not regResult Is Nothing Then
+                    registryKey.DeleteValue(Application.ProductName)
 
                     ' When the Run entry existed, it is removed and this start ends without
                     ' showing any window. Finally still closes the key.
@@ -140,7 +140,7 @@ Module mdlMain
             Catch ex As Exception
                 PrintLog("mniTask_SettingHideMode_Click registry delete error. " & Chr(13) & Chr(10) & ex.ToString & Chr(13) & Chr(10) & ex.Message & Chr(13) & Chr(10) & ex.StackTrace)
             Finally
-                regsitryKey.Close()
+                registryKey.Close()
             End Try
 
         End If
@@ -211,12 +211,12 @@ Module mdlMain
                     gAppDir = gAppDir & "JalnoDor"
 
                     If Not Directory.Exists(gAppDir) Then
-                        Dim gNewDir As String
-                        gNewDir = gAppDir.Replace("JalnoDor", "GalrolixVavi")
+                        Dim oldDir As String
+                        oldDir = gAppDir.Replace("JalnoDor", "GalrolixVavi")
 
-                        If (Directory.Exists(gNewDir)) Then
+                        If (Directory.Exists(oldDir)) Then
 
-                            System.IO.Directory.Move(gNewDir, gAppDir)
+                            System.IO.Directory.Move(oldDir, gAppDir)
 
                         Else
 
@@ -273,14 +273,14 @@ Module mdlMain
     ''' </summary>
     Public Sub SaveJalnoDorSettings()
         Try
-            Dim serializer2 As XmlSerializer = _
+            Dim serializer As XmlSerializer = _
                 New XmlSerializer(GetType(clsSettings))
             ' 書き込むファイルを開く（UTF-8 BOM無し）
             Dim sw As StreamWriter = New StreamWriter(gAppDir & "\" & SETTING_JALNODOR, False, New System.Text.UTF8Encoding(False))
 
             Try
                 ' シリアル化し、XMLファイルに保存する
-                serializer2.Serialize(sw, gSettings)
+                serializer.Serialize(sw, gSettings)
             Catch ex As Exception
             Finally
                 ' ファイルを閉じる
