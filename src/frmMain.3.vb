@@ -197,7 +197,7 @@ Partial Public Class frmMain
                         Threading.Thread.Sleep(2000)
                         Try
                             '.endファイル読込
-                            Dim bfEndFile() As Byte = wWebClient.DownloadData(strEndFile)
+                            wWebClient.DownloadData(strEndFile)
 
                             'keyword.in読込
                             Dim bfTsv() As Byte = wWebClient.DownloadData(strTsvFile)

@@ -149,9 +149,7 @@ Partial Public Class frmMain
                                 ' Column 3 is added before column 2, so the list shows 0, 3, 2,
                                 ' then the date.
                                 If columns.Length > 3 Then
-                                    With item.SubItems.Add(columns(3))
-
-                                    End With
+                                    item.SubItems.Add(columns(3))
                                 Else
 
                                     item.SubItems.Add("")
@@ -168,9 +166,7 @@ Partial Public Class frmMain
 
                                     End If
 
-                                    With item.SubItems.Add(columns(2))
-
-                                    End With
+                                    item.SubItems.Add(columns(2))
 
                                 Else
 
@@ -376,11 +372,11 @@ Partial Public Class frmMain
         g.FillRectangle(Brushes.White, 0, 0, w, h)
         Dim heightRatio As Double
         Dim widthRatio As Double
-        widthRatio = CDbl(w) / CDbl(image.Width)
-        heightRatio = CDbl(h) / CDbl(image.Height)
+        widthRatio = w / image.Width
+        heightRatio = h / image.Height
         Dim resizeRatio As Double = Math.Min(widthRatio, heightRatio)
-        Dim newWidth As Integer = CInt((image.Width * resizeRatio))
-        Dim newHeight As Integer = CInt((image.Height * resizeRatio))
+        Dim newWidth As Integer = CInt(image.Width * resizeRatio)
+        Dim newHeight As Integer = CInt(image.Height * resizeRatio)
         '' Draw the image centered on the backing image.
         g.DrawImage(image, _
          (w - newWidth) \ 2, _

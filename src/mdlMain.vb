@@ -189,15 +189,12 @@ Module mdlMain
     ''' </summary>
     Private Sub LoadAppDataPath()
         Try
-            Dim folders() As String
             ' The upper bound is 3, so the array holds four candidate base folders.
-            Dim folders1(3) As String
-            folders1(0) = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
-            folders1(1) = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
-            folders1(2) = System.IO.Path.GetTempPath
-            folders1(3) = System.IO.Path.GetDirectoryName(Application.ExecutablePath)
-
-            folders = folders1
+            Dim folders(3) As String
+            folders(0) = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
+            folders(1) = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+            folders(2) = System.IO.Path.GetTempPath
+            folders(3) = System.IO.Path.GetDirectoryName(Application.ExecutablePath)
 
             ' フォルダが存在するかどうか調べる
             For Each f As String In folders
