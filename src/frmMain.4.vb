@@ -29,7 +29,7 @@ Partial Public Class frmMain
         Try
             '初期設定
 
-            Me.Text = "ダハナビ最安値・比較ツール"
+            Me.Text = AppCaption
 
             TaskIcon.Text = Me.Text
 
@@ -65,7 +65,7 @@ Partial Public Class frmMain
 
                 End If
 
-                Dim strFile As String = gAppDir & "\JalnoDor.error"
+                Dim strFile As String = gAppDir & "\" & LOG_ERROR
                 If System.IO.File.Exists(strFile) Then
                     ' The error log is removed only when it was last written more than 14 days
                     ' ago. A failed delete is ignored.

@@ -74,7 +74,7 @@ Module mdlMain
 
                 '最新バージョンを調べる
                 Dim verUrl As String
-                verUrl = "https://www.pricecheck.example/software/jalnodor.ver"
+                verUrl = COST_HIKAKU & "/software/jalnodor.ver"
 
                 ' CWebClient オブジェクトを作成する
                 Dim wc As New System.Net.WebClient()
@@ -108,7 +108,7 @@ Module mdlMain
                 End If
 
             Catch ex As Exception
-                PrintLog("[MAIN] check software version" & Chr(13) & Chr(10) & ex.ToString)
+                PrintLog("[MAIN] check software version" & vbCrLf & ex.ToString)
             End Try
 
         Catch ex As Exception
@@ -138,7 +138,7 @@ Module mdlMain
                     Return
                 End If
             Catch ex As Exception
-                PrintLog("mniTask_SettingHideMode_Click registry delete error. " & Chr(13) & Chr(10) & ex.ToString & Chr(13) & Chr(10) & ex.Message & Chr(13) & Chr(10) & ex.StackTrace)
+                PrintLog("mniTask_SettingHideMode_Click registry delete error. " & vbCrLf & ex.ToString & vbCrLf & ex.Message & vbCrLf & ex.StackTrace)
             Finally
                 registryKey.Close()
             End Try
@@ -224,13 +224,13 @@ Module mdlMain
                     End If
                     Exit Sub
                 Catch ex As Exception
-                    PrintLog("LoadAppDataPath error[" & f & "]. " & Chr(13) & Chr(10) & ex.ToString & Chr(13) & Chr(10) & ex.Message & Chr(13) & Chr(10) & ex.StackTrace)
+                    PrintLog("LoadAppDataPath error[" & f & "]. " & vbCrLf & ex.ToString & vbCrLf & ex.Message & vbCrLf & ex.StackTrace)
                 End Try
             Next
             Exit Sub
 
         Catch ex As Exception
-            PrintLog("LoadAppDataPath error. " & Chr(13) & Chr(10) & ex.ToString & Chr(13) & Chr(10) & ex.Message & Chr(13) & Chr(10) & ex.StackTrace)
+            PrintLog("LoadAppDataPath error. " & vbCrLf & ex.ToString & vbCrLf & ex.Message & vbCrLf & ex.StackTrace)
         End Try
     End Sub
 
@@ -260,7 +260,7 @@ Module mdlMain
             End If
 
         Catch ex As Exception
-            PrintLog("GetJalnoDorSettings error. " & Chr(13) & Chr(10) & ex.ToString & Chr(13) & Chr(10) & ex.Message & Chr(13) & Chr(10) & ex.StackTrace)
+            PrintLog("GetJalnoDorSettings error. " & vbCrLf & ex.ToString & vbCrLf & ex.Message & vbCrLf & ex.StackTrace)
         End Try
 
     End Sub
@@ -285,7 +285,7 @@ Module mdlMain
             End Try
 
         Catch ex As Exception
-            PrintLog("SaveJalnoDorSettings error. " & Chr(13) & Chr(10) & ex.ToString & Chr(13) & Chr(10) & ex.Message & Chr(13) & Chr(10) & ex.StackTrace)
+            PrintLog("SaveJalnoDorSettings error. " & vbCrLf & ex.ToString & vbCrLf & ex.Message & vbCrLf & ex.StackTrace)
         End Try
     End Sub
 
@@ -369,7 +369,7 @@ Module mdlMain
 
             Try
                 ' WriteLine plus the extra CRLF leaves a blank line between entries.
-                w.WriteLine("[" & Format(Now, "yyyy/MM/dd HH:mm:ss.fff") & "]" & Msg & Chr(13) & Chr(10))
+                w.WriteLine("[" & Format(Now, "yyyy/MM/dd HH:mm:ss.fff") & "]" & Msg & vbCrLf)
             Catch ex As Exception
             Finally
                 ' Close the stream.
